@@ -6,6 +6,7 @@ Module Program
         OO_00oOO.ProjectPath = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src")) & "/"
         OO_00oOO.Database.ReadXmlSchema(OO_00oOO.ProjectPath & "LiteInvoiceNew2024.xsd")
         OO_00oOO.Database.ReadXml(args(0))
+        OO_00oOO.Database.AcceptChanges()
         ' The project's own start code, as the host runs it when the project opens.
         UserCode.A0R8veOoqKtsESHTW()
         UserCode.AfemUMx750o4huKkE()

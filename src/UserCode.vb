@@ -54,9 +54,10 @@ row1.Save
 Next
 
 End If
-' The current row is deleted only after the linked rows are handled. A failure above leaves the
-' payment in place.
+' The current row is deleted and saved only after the linked rows are handled. A failure above
+' leaves the payment in place.
 OO_00oOO.CurrentTable.Current.Delete
+OO_00oOO.DataTables("dbo_钱款流水").Save
 ' Reload drops the rows that SQLDeleteFor removed in the database but that are still loaded in the
 ' grid.
 OO_00oOO.DataTables("dbo_钱款流水").Load(True)
@@ -500,8 +501,8 @@ Dim lastRow As Foxtable.DataRow
 lastRow = OO_00oOO.DataTables("dbo_单位信息").Find("_Identify='" & maxId & "'")
 Dim lastNo As Integer
 ' The stored number must contain a hyphen with an integer after it, otherwise the split or the
-' conversion fails. E.g. "…-57" gives 57.
-lastNo = lastRow("单位编号").Split("-")(1)
+' conversion fails. E.g. "…-57" gives 57. With no named row lastNo stays 0, so numbering starts at 1.
+If Not lastRow Is Nothing Then lastNo = lastRow("单位编号").Split("-")(1)
 ' The next number gets the fixed prefix, e.g. 57 becomes "…-58". The new row is unsaved, so the
 ' query above does not count it.
 r1("单位编号") = "pelvivan-" & (lastNo + 1)

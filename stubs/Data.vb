@@ -1,6 +1,7 @@
 ' Stand-in for the host program's API, not the host: its tables, rows and columns over the DataSet
 ' that replaces the database. The tables are the database itself, so what the SQL members change,
-' the grid shows. Filters and expressions are evaluated by System.Data; a null value reads as Nothing.
+' the grid shows; Save keeps what the grid changed and a reload drops what was not saved. Filters and
+' expressions are evaluated by System.Data; a null value reads as Nothing.
 
 Public Class DataTable
     Public ReadOnly Source As Data.DataTable
@@ -38,6 +39,7 @@ Public Class DataTable
     Public Sub SQLReplaceFor(column As String, value As Object, filter As String, Optional ignored As Boolean = False)
         For Each r In Source.Select(filter)
             r(column) = value
+            r.AcceptChanges()
         Next
     End Sub
 
@@ -49,8 +51,9 @@ Public Class DataTable
         Source.AcceptChanges()
     End Sub
 
-    ''' <summary>The table is the database: there is nothing to fetch again, the reload is recorded.</summary>
+    ''' <summary>The table is the database: a reload drops the changes not saved, and is recorded.</summary>
     Public Sub Load(Optional ignored As Boolean = False)
+        Source.RejectChanges()
         OO_00oOO.Recorded.Add("reloaded: " & Name)
     End Sub
 

@@ -25,6 +25,7 @@ Public Class RecordJobsTests
         Assert.Equal({"尾款", "--单号HK1 回款了 手改"}, Column("dbo_钱款流水", "备注"))
         Assert.Equal({"", "已回款"}, Column("dbo_钱款流水", "应收款状态"))
         Assert.Contains("reloaded: dbo_钱款流水", OO_00oOO.Recorded)
+        Assert.Null(OO_00oOO.Database.GetChanges())
     End Sub
 
     <Theory>
@@ -115,6 +116,13 @@ Public Class RecordJobsTests
         UserCode.AoqLgUFeFXJOOhcMk(New ContextCommandEventArgs)
         Assert.Equal({"pelvivan-57", "pelvivan-12", "pelvivan-90", "pelvivan-13"}, Column("dbo_单位信息", "单位编号"))
         Assert.Equal({"form opened: 单位信息"}, OO_00oOO.Recorded)
+    End Sub
+
+    <Fact>
+    Public Sub NewCustomerNumbersFromOneWithNoNamedRow()
+        Add("dbo_单位信息", "_Identify", 3, "单位编号", "pelvivan-90", "单位名称", "")
+        UserCode.AoqLgUFeFXJOOhcMk(New ContextCommandEventArgs)
+        Assert.Equal({"pelvivan-90", "pelvivan-1"}, Column("dbo_单位信息", "单位编号"))
     End Sub
 
     <Theory>
