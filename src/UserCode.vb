@@ -14,41 +14,39 @@ End Sub
 ''' paid-back marks it left on other records.
 ''' </summary>
 Public Sub AxsjTgX05rmLYPbAp(ByVal e As Foxtable.ContextCommandEventArgs)
-Dim dic1 As System.Collections.Generic.List(Of Foxtable.DataRow)
+Dim markedRows As System.Collections.Generic.List(Of Foxtable.DataRow)
 Dim row1 As Foxtable.DataRow
 ' A payment that carries an invoice number is refused here. It can only be deleted after the
 ' invoice is deleted, which clears that number.
-If (OO_00oOO.CurrentTable.Current.Item("开票流水单号") <> "") Then
+If OO_00oOO.CurrentTable.Current.Item("开票流水单号") <> "" Then
 MessageBox.Show("当前汇款流水已开票，不能删除")
 Exit Sub
 End If
 Dim result As DialogResult
 result = MessageBox.Show("确定删除当前流水吗？不可恢复？", "提示", MessageBoxButtons.YesNo)
-If (result = DialogResult.No) Then
+If result = DialogResult.No Then
 Exit Sub
 End If
-Dim ls_string As String
-ls_string = OO_00oOO.CurrentTable.Current.Item("流水单号")
-Dim ls_sql As String
+Dim paymentNo As String
+paymentNo = OO_00oOO.CurrentTable.Current.Item("流水单号")
+Dim escapedNo As String
 ' Single quotes are doubled so the number can sit inside a SQL string literal, e.g. A'B becomes
 ' A''B.
-ls_sql = Replace(ls_string, "'", "''")
-Dim dt1 As Foxtable.DataTable
-dt1 = OO_00oOO.DataTables("dbo_钱款流水")
+escapedNo = Replace(paymentNo, "'", "''")
 ' The derived rows are matched by exact remark text, "<number>的多余金额" or "<number>的应收/应付金额". A
 ' remark edited by hand will not be removed.
-dt1.SQLDeleteFor("备注='" & ls_sql & "的多余金额' or 备注='" & ls_sql & "的应收/应付金额'")
-Dim str1 As String
-' str1 stays unescaped because it is replaced in memory below. Only the copy placed in the SQL
+OO_00oOO.DataTables("dbo_钱款流水").SQLDeleteFor("备注='" & escapedNo & "的多余金额' or 备注='" & escapedNo & "的应收/应付金额'")
+Dim marker As String
+' marker stays unescaped because it is replaced in memory below. Only the copy placed in the SQL
 ' text is escaped.
-str1 = "--单号" & ls_string & " 回款了"
+marker = "--单号" & paymentNo & " 回款了"
 ' The pattern has a leading % only, so it matches remarks that end with the marker.
-dic1 = OO_00oOO.DataTables("dbo_钱款流水").SQLSelect("备注 like '%" & Replace(str1, "'", "''") & "'")
-If (dic1.Count > 0) Then
-For Each row1 In dic1
+markedRows = OO_00oOO.DataTables("dbo_钱款流水").SQLSelect("备注 like '%" & Replace(marker, "'", "''") & "'")
+If markedRows.Count > 0 Then
+For Each row1 In markedRows
 ' Replace removes every occurrence of the marker in the remark, not only the trailing one. The
 ' receivable status is then emptied and each row is saved on its own.
-row1("备注") = ((row1("备注")).ToString).Replace(str1, "")
+row1("备注") = row1("备注").ToString.Replace(marker, "")
 row1("应收款状态") = ""
 row1.Save
 Next
