@@ -232,9 +232,9 @@ Dim 开票流水单号 As String
 ' Only the exact status 已审核 blocks deletion. Any other value, including empty, is allowed through
 ' to the confirmation.
 If Not OO_00oOO.CurrentTable.Current.Item("状态") = "已审核" Then
-Dim r1 As DialogResult
-r1 = MessageBox.Show("确定删除当前的开票吗？", "提示", MessageBoxButtons.YesNo)
-If r1 = DialogResult.No Then Exit Sub
+Dim result As DialogResult
+result = MessageBox.Show("确定删除当前的开票吗？", "提示", MessageBoxButtons.YesNo)
+If result = DialogResult.No Then Exit Sub
 OO_00oOO.DataTables("dbo_开票流水").SQLDeleteFor("开票流水单号='" + 开票流水单号 + "'")
 OO_00oOO.DataTables("dbo_开票流水明细表").SQLDeleteFor("开票流水单号='" + 开票流水单号 + "'")
 ' Clear 选中 before 开票流水单号, because both updates select payment rows by 开票流水单号. Clearing the number
