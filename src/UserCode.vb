@@ -283,10 +283,7 @@ End Sub '用户代码结束
 ''' </summary>
 Public Sub AfemUMx750o4huKkE() '要插入的用户代码
 '声明变量
-Dim Menu As RibbonMenu.ContextMenu
 Dim MenuRange As RibbonMenu.ContextMenu
-'获取单元格命令菜单
-Menu= OO_00oOO.ContextMenus("Cell")
 MenuRange= OO_00oOO.ContextMenus("Range")
 If MenuRange.Items.Count=0 then
 MenuRange.Items.Add(OO_00oOO.ContextMenus("Cell").Items("Cut"),false)
