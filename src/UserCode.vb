@@ -442,7 +442,7 @@ Public Sub AR967noK3KlOKqGfs(ByVal e As Foxtable.ContextCommandEventArgs)
 Syscmd.GridTree.MoveLeft()
 End Sub
 Public Sub AcBWp50L54j8t3NvF(ByVal e As Foxtable.ContextCommandEventArgs)
-Syscmd.Filter.[Like]()
+Syscmd.Filter.Like()
 End Sub
 Public Sub ApPHFdX5oxkFSsgcw(ByVal e As Foxtable.ContextCommandEventArgs)
 Syscmd.Filter.NotBetween()
@@ -616,8 +616,8 @@ cmValue.Delimiter = col1.IsNumeric
 Dim txt As String
 If col1.IsDate Then
 ' Hour and minute matching is offered only when the column's format holds a time.
-cmSamePeriod.Items("Hour").Visible = Not (col1.DataCol.DateTimeFormat = DateTimeFormatEnum.[Date])
-cmSamePeriod.Items("Minute").Visible = Not (col1.DataCol.DateTimeFormat = DateTimeFormatEnum.[Date])
+cmSamePeriod.Items("Hour").Visible = Not (col1.DataCol.DateTimeFormat = DateTimeFormatEnum.Date)
+cmSamePeriod.Items("Minute").Visible = Not (col1.DataCol.DateTimeFormat = DateTimeFormatEnum.Date)
 End If
 ' Boolean columns keep only the true/false filters. Equality, comparison, duplicate and null
 ' commands are hidden.
