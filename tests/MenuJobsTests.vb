@@ -1,4 +1,4 @@
-' Jobs 12 to 27 of shared/jobs.md: menus shaped by the grid's state, the start code and the host's own commands.
+' Menus shaped by the grid's state, the start code and the host's own commands.
 
 Public Class MenuJobsTests
     Public Sub New()

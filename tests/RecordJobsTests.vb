@@ -1,4 +1,4 @@
-' Jobs 1 to 11 of shared/jobs.md: the handlers that change records, open forms and write reports.
+' The handlers that change records, open forms and write reports.
 Imports NPOI.HSSF.UserModel
 
 Public Class RecordJobsTests
